@@ -10,7 +10,7 @@ Imports Windows.UI.Xaml.Controls
 Public NotInheritable Partial Class MainPage
     Inherits Page
 
-    Private clientSocket As TcpClient
+    Private clientSocket As New TcpClient
     Private networkStream As NetworkStream
 
     Public Sub Main()

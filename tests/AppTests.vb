@@ -1,0 +1,61 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports ExampleCode
+Imports Windows.UI.Xaml
+Imports Windows.UI.Xaml.Controls
+Imports Xunit
+
+' Each test runs the app's own start into a fresh window, as the example does, with the example
+' server listening.
+Public Class AppTests
+    Implements IDisposable
+
+    Private ReadOnly server As New TcpListener(IPAddress.Loopback, 5687)
+
+    Private Shared Function Launch() As MainPage
+        GetType(MainPage).Assembly.EntryPoint.Invoke(Nothing, BindingFlags.DoNotWrapExceptions, Nothing, Nothing, Nothing)
+        Return CType(Window.Current.Content, Frame).Content
+    End Function
+
+    Public Sub New()
+        Window.Current.Content = Nothing
+        server.Start()
+        Task.Run(Sub() ExampleServer.Program.Serve(server))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        server.Stop()
+    End Sub
+
+    <Fact>
+    Public Sub LaunchShowsMainPageWithHintAndASecondLaunchKeepsIt()
+        Dim page = Launch()
+        Assert.StartsWith("Please ensure that example ", CType(page.FindName("txtInput"), TextBox).Text)
+        Assert.Same(page, Launch())
+    End Sub
+
+    <Fact>
+    Public Sub LaunchThrowsWhenThePageCannotLoad()
+        Dim markup = Path.Combine(AppContext.BaseDirectory, "MainPage.xaml")
+        File.Move(markup, markup & ".away")
+        Try
+            Assert.Equal("Failed to load Page ExampleCode.MainPage", Assert.Throws(Of Exception)(Sub() Launch()).Message)
+        Finally
+            File.Move(markup & ".away", markup)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LoadWithoutServerEndsInConnectError()
+        server.Stop()
+        Assert.Throws(Of SocketException)(Sub() Launch())
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheWindowCompletesTheSuspendingDeferral()
+        Launch()
+        Window.Current.Close()
+    End Sub
+End Class
