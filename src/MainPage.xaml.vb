@@ -43,8 +43,8 @@ Environment.NewLine & "before connecting!"
             Dim Response(clientSocket.ReceiveBufferSize) As Byte
             ' Read blocks on the UI thread until the server replies, so the page stops responding
             ' while it waits.
-            networkStream.Read(Response, 0, CInt(clientSocket.ReceiveBufferSize))
-            Dim ReturnData As String = Encoding.ASCII.GetString(Response)
+            Dim BytesRead As Integer = networkStream.Read(Response, 0, CInt(clientSocket.ReceiveBufferSize))
+            Dim ReturnData As String = Encoding.ASCII.GetString(Response, 0, BytesRead)
             AddText("Result: " & ReturnData)
         Else
             If networkStream.CanRead = False Then

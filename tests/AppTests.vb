@@ -54,6 +54,16 @@ Public Class AppTests
     End Sub
 
     <Fact>
+    Public Sub SendShowsEachInputAndTheServersReply()
+        Dim page = Launch()
+        For Each line In {"hello", "second line"}
+            page.FindName("txtInput").Text = line
+            page.FindName("btnSend").PerformClick()
+        Next
+        Assert.Equal(String.Join(Environment.NewLine, "Input: hello", "Result: hello", "Input: second line", "Result: second line", ""), CStr(page.FindName("txtOutput").Text))
+    End Sub
+
+    <Fact>
     Public Sub ClosingTheWindowCompletesTheSuspendingDeferral()
         Launch()
         Window.Current.Close()
