@@ -22,7 +22,7 @@ Public Class AppTests
     Public Sub New()
         Window.Current.Content = Nothing
         server.Start()
-        Task.Run(Sub() ExampleServer.Program.Serve(server))
+        ExampleServer.Program.Serve(server)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

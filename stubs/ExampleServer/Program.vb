@@ -8,18 +8,15 @@ Public Module Program
         Dim listener As New TcpListener(IPAddress.Loopback, 5687)
         listener.Start()
         Console.WriteLine("Example server listening on 127.0.0.1:5687")
-        Serve(listener)
+        Serve(listener).Wait()
     End Sub
 
-    ' Serves each client that comes, on its own task, until the listener stops.
-    Public Sub Serve(listener As TcpListener)
+    ' Echoes each client that comes, without waiting for the ones before it, until the listener stops.
+    Public Async Function Serve(listener As TcpListener) As Task
         Do
-            Dim client = listener.AcceptTcpClient()
-            Task.Run(Sub()
-                         Using client
-                             client.GetStream().CopyTo(client.GetStream())
-                         End Using
-                     End Sub)
+            Dim client = Await listener.AcceptTcpClientAsync()
+            Dim stream = client.GetStream()
+            Call stream.CopyToAsync(stream).ContinueWith(Sub(copy) client.Dispose())
         Loop
-    End Sub
+    End Function
 End Module
