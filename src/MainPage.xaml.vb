@@ -28,6 +28,8 @@ Environment.NewLine & "before connecting!"
     End Sub
 
     Private Sub BtnSend_Click(sender As Object, e As Windows.UI.Xaml.RoutedEventArgs) Handles btnSend.Click
+        ' An empty input sends no bytes, so no reply would come and Read would wait forever.
+        If txtInput.Text = "" Then Return
         Dim networkStream As NetworkStream = clientSocket.GetStream
 
         If networkStream.CanWrite And networkStream.CanRead Then

@@ -56,9 +56,10 @@ Public Class AppTests
     <Fact>
     Public Sub SendShowsEachInputAndTheServersReply()
         Dim page = Launch()
-        For Each line In {"hello", "second line"}
+        ' An empty input comes in between: it must not leave Send waiting for a reply.
+        For Each line In {"hello", "", "second line"}
             page.FindName("txtInput").Text = line
-            page.FindName("btnSend").PerformClick()
+            Assert.True(Task.Run(Sub() page.FindName("btnSend").PerformClick()).Wait(10000), "Send did not return for """ & line & """")
         Next
         Assert.Equal(String.Join(Environment.NewLine, "Input: hello", "Result: hello", "Input: second line", "Result: second line", ""), CStr(page.FindName("txtOutput").Text))
     End Sub
