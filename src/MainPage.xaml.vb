@@ -45,7 +45,7 @@ Environment.NewLine & "before connecting!"
             Dim Response(clientSocket.ReceiveBufferSize) As Byte
             ' Read blocks on the UI thread until the server replies, so the page stops responding
             ' while it waits.
-            Dim BytesRead As Integer = networkStream.Read(Response, 0, CInt(clientSocket.ReceiveBufferSize))
+            Dim BytesRead As Integer = networkStream.Read(Response, 0, clientSocket.ReceiveBufferSize)
             Dim ReturnData As String = Encoding.ASCII.GetString(Response, 0, BytesRead)
             AddText("Result: " & ReturnData)
         Else
